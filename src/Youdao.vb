@@ -6,7 +6,7 @@ Imports System.Deployment.Application
 Public Class Youdao
     Implements InterfaceTransfer
 
-    Private Const URL As String = "http://fanyi.youdao.com/translate" 'url地址
+    Private Shared ReadOnly URL As String = If(System.Configuration.ConfigurationManager.AppSettings("youdao_url"), "http://fanyi.youdao.com/translate") 'url地址
     Sub New()
     End Sub
 
