@@ -151,4 +151,17 @@ Public Class ProgramTests
             DoubleClick(mini)
         End Try
     End Sub
+
+    <Fact>
+    Sub Helpers_hash_encrypt_and_reach_a_server()
+        Dim hasher As New Md5
+        Assert.Equal("5d41402abc4b2a76b9719d911017c592", hasher.getMd5Hash("hello"))
+        Assert.True(hasher.verifyMd5Hash("hello", "5D41402ABC4B2A76B9719D911017C592"))
+        Assert.False(hasher.verifyMd5Hash("hello!", "5d41402abc4b2a76b9719d911017c592"))
+        Assert.Equal("你好 world", Md5.DecryptDes(Md5.EncryptDes("你好 world")))
+        Dim url As String = "http://127.0.0.1:8090/translate?type=EN2ZH_CN&i=hello"
+        Assert.Contains("你好", HttpHelp.AllHttpRequest(url, "POST", "{}"))
+        Assert.Contains("你好", New HttpHelp().PostRequest("<q/>", url))
+        Assert.Contains("你好", HttpHelp.AllHttpUploadFile(url, GetType(ProgramTests).Assembly.Location))
+    End Sub
 End Class
