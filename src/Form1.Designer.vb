@@ -51,6 +51,7 @@ Partial Class Form1
         '
         'engine_box
         '
+        Me.engine_box.DisplayMember = "engine_name"
         Me.engine_box.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
         Me.engine_box.Location = New System.Drawing.Point(12, 12)
         Me.engine_box.Name = "engine_box"
@@ -59,6 +60,7 @@ Partial Class Form1
         '
         'from_box
         '
+        Me.from_box.DisplayMember = "show_name"
         Me.from_box.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
         Me.from_box.Location = New System.Drawing.Point(120, 12)
         Me.from_box.Name = "from_box"
@@ -67,6 +69,7 @@ Partial Class Form1
         '
         'to_box
         '
+        Me.to_box.DisplayMember = "show_name"
         Me.to_box.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
         Me.to_box.Location = New System.Drawing.Point(208, 12)
         Me.to_box.Name = "to_box"

@@ -6,16 +6,13 @@ Public Class Form1
         New Language(2, "en", "英文"), New Language(2, "zh-CHS", "中文"), New Language(2, "ja", "日文")}
 
     Private Sub Form1_Load(sender As Object, e As EventArgs) Handles MyBase.Load
-        engine_box.DisplayMember = "engine_name"
         engine_box.DataSource = engines
     End Sub
 
     '只列出所选引擎的语言
     Private Sub engine_box_SelectedIndexChanged(sender As Object, e As EventArgs) Handles engine_box.SelectedIndexChanged
         Dim id As Integer = CType(engine_box.SelectedItem, TransEngine).id
-        from_box.DisplayMember = "show_name"
         from_box.DataSource = languages.FindAll(Function(l) l.engine = id)
-        to_box.DisplayMember = "show_name"
         to_box.DataSource = languages.FindAll(Function(l) l.engine = id)
         to_box.SelectedIndex = 1
     End Sub
