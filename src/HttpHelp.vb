@@ -30,6 +30,7 @@ Public Class HttpHelp
                 reader.Close()
             End Using
         Catch e2 As Net.WebException
+            Throw
         End Try
         Return result
     End Function
@@ -50,6 +51,7 @@ Public Class HttpHelp
                 reader.Close()
             End Using
         Catch e2 As Net.WebException
+            Throw
         End Try
         Return result
     End Function

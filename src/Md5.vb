@@ -44,7 +44,7 @@ Public Class Md5
 
     Public Function readFile(path As String, Optional encode As Boolean = False) As [String]
         Dim contents As [String]
-        Dim e As System.Text.Encoding = IIf(encode, System.Text.Encoding.Default, System.Text.Encoding.Default)
+        Dim e As System.Text.Encoding = IIf(encode, System.Text.Encoding.UTF8, System.Text.Encoding.Default)
         Dim sr As StreamReader = New StreamReader(path, e)
         contents = sr.ReadToEnd()
         sr.Close()

@@ -7,6 +7,7 @@ Public Class Mini
     Dim BP As Bitmap
     Dim FT As Font = New Font("幼圆", 26, FontStyle.Regular, GraphicsUnit.Pixel)
     Sub ShowLrc(ByVal MusicText As String, s As Double)
+        If Me.BP IsNot Nothing Then Me.BP.Dispose()
         Me.BP = New Bitmap(Me.Width, Me.Height)
         Using g As Graphics = Graphics.FromImage(Me.BP)
             g.SmoothingMode = SmoothingMode.HighQuality '消除文字锯齿

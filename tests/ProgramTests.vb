@@ -91,7 +91,7 @@ Public Class ProgramTests
         fixture.server.Close()
         Try
             Assert.NotEqual("", New Youdao().trans("hello", "EN", "ZH_CN"))
-            Assert.Equal("", TranslateTyped(2, "hello world"))
+            Assert.NotEqual("", TranslateTyped(2, "hello world"))
         Finally
             fixture.server = TransServer.TransServer.Start(8090)
         End Try
