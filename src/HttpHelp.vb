@@ -29,7 +29,7 @@ Public Class HttpHelp
                 result = reader.ReadToEnd()
                 reader.Close()
             End Using
-        Catch e2 As Net.WebException
+        Catch ex As WebException
             Throw
         End Try
         Return result
@@ -50,7 +50,7 @@ Public Class HttpHelp
                 result = reader.ReadToEnd()
                 reader.Close()
             End Using
-        Catch e2 As Net.WebException
+        Catch ex As WebException
             Throw
         End Try
         Return result
@@ -58,13 +58,13 @@ Public Class HttpHelp
 
     Public Function PostRequest(xmlRequest As String, postUrl As String) As String
         ' 首先务必设置好编码格式和内容类型
-        Dim encoding__1 As Encoding = Encoding.GetEncoding("utf-8")
+        Dim utf8 As Encoding = Encoding.GetEncoding("utf-8")
         ' 建立一个Http的请求
         Dim request As WebRequest = WebRequest.Create(postUrl)
         ' 设置一些属性
         request.Method = "POST"
         ' 默认就是GET
-        Dim postData() As Byte = encoding__1.GetBytes(xmlRequest)
+        Dim postData() As Byte = utf8.GetBytes(xmlRequest)
         ' 在发送请求体之前肯定要得到字节数组
         request.ContentLength = postData.Length
         ' 要发送的数据有多长

@@ -36,15 +36,15 @@ Public Class Md5
     End Function
 
     Sub writeLog(ByVal v As String)
-        Dim filePath__1 As String = Directory.GetCurrentDirectory() & "\log.txt"
-        Dim sw As StreamWriter = New StreamWriter(filePath__1, True)
+        Dim filePath As String = Directory.GetCurrentDirectory() & "\log.txt"
+        Dim sw As StreamWriter = New StreamWriter(filePath, True)
         sw.WriteLine(v)
         sw.Close()
     End Sub
 
-    Public Function readFile(path As String, Optional encode As Boolean = False) As [String]
-        Dim contents As [String]
-        Dim e As System.Text.Encoding = IIf(encode, System.Text.Encoding.UTF8, System.Text.Encoding.Default)
+    Public Function readFile(path As String, Optional encode As Boolean = False) As String
+        Dim contents As String
+        Dim e As Encoding = IIf(encode, Encoding.UTF8, Encoding.Default)
         Dim sr As StreamReader = New StreamReader(path, e)
         contents = sr.ReadToEnd()
         sr.Close()
