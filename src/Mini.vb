@@ -6,7 +6,7 @@ Public Class Mini
     Dim Y As Integer
     Dim BP As Bitmap
     Dim FT As Font = New Font("幼圆", 26, FontStyle.Regular, GraphicsUnit.Pixel)
-    Sub ShowLrc(ByVal MusicText As String, s As Double)
+    Sub ShowLrc(ByVal TransText As String, s As Double)
         If Me.BP IsNot Nothing Then Me.BP.Dispose()
         Me.BP = New Bitmap(Me.Width, Me.Height)
         Using g As Graphics = Graphics.FromImage(Me.BP)
@@ -15,27 +15,26 @@ Public Class Mini
             g.TextRenderingHint = Drawing.Text.TextRenderingHint.AntiAliasGridFit '文字抗锯齿
             X = 20 '初始位置
             Y = 20 '初始位置
-            Dim s2 As Integer = 80
-            s2 = IIf((ownChinese(MusicText) = False), 80, 30) '每行字数
-            For c As Integer = 1 To Math.Ceiling(Len(MusicText) / s2) '得到设定的行数
-                Dim content As String = Mid(MusicText, (c - 1) * s2 + 1, s2) '从要显示的歌词中截取相应的文字
+            Dim lineLength As Integer = IIf((hasChinese(TransText) = False), 80, 30) '每行字数
+            For c As Integer = 1 To Math.Ceiling(Len(TransText) / lineLength) '得到设定的行数
+                Dim content As String = Mid(TransText, (c - 1) * lineLength + 1, lineLength) '从要显示的译文中截取相应的文字
 
-                For scaleON As Integer = 1 To 5 '外投影
-                    Using b As LinearGradientBrush = New LinearGradientBrush(New Point(0, 0), New Point(0, 1), Color.FromArgb((90 - 18 * scaleON), 0, 0, 0), Color.FromArgb((100 - scaleON * 20), 0, 0, 0)) '前景画刷
-                        g.DrawString(content, FT, b, X + scaleON, Y + scaleON)
+                For offset As Integer = 1 To 5 '外投影
+                    Using b As LinearGradientBrush = New LinearGradientBrush(New Point(0, 0), New Point(0, 1), Color.FromArgb((90 - 18 * offset), 0, 0, 0), Color.FromArgb((100 - offset * 20), 0, 0, 0)) '前景画刷
+                        g.DrawString(content, FT, b, X + offset, Y + offset)
                     End Using
                 Next
 
-                For scaleON As Integer = 1 To 3 '外描边
-                    Using b As LinearGradientBrush = New LinearGradientBrush(New Point(0, 0), New Point(0, 1), Color.FromArgb((90 - 30 * scaleON), 0, 0, 0), Color.FromArgb((90 - 30 * scaleON), 0, 0, 0)) '前景画刷
-                        g.DrawString(content, FT, b, X - scaleON, Y)
-                        g.DrawString(content, FT, b, X - scaleON, Y - scaleON)
-                        g.DrawString(content, FT, b, X, Y - scaleON)
-                        g.DrawString(content, FT, b, X + scaleON, Y - scaleON)
-                        g.DrawString(content, FT, b, X + scaleON, Y)
-                        g.DrawString(content, FT, b, X + scaleON, Y + scaleON)
-                        g.DrawString(content, FT, b, X, Y + scaleON)
-                        g.DrawString(content, FT, b, X - scaleON, Y + scaleON)
+                For offset As Integer = 1 To 3 '外描边
+                    Using b As LinearGradientBrush = New LinearGradientBrush(New Point(0, 0), New Point(0, 1), Color.FromArgb((90 - 30 * offset), 0, 0, 0), Color.FromArgb((90 - 30 * offset), 0, 0, 0)) '前景画刷
+                        g.DrawString(content, FT, b, X - offset, Y)
+                        g.DrawString(content, FT, b, X - offset, Y - offset)
+                        g.DrawString(content, FT, b, X, Y - offset)
+                        g.DrawString(content, FT, b, X + offset, Y - offset)
+                        g.DrawString(content, FT, b, X + offset, Y)
+                        g.DrawString(content, FT, b, X + offset, Y + offset)
+                        g.DrawString(content, FT, b, X, Y + offset)
+                        g.DrawString(content, FT, b, X - offset, Y + offset)
                     End Using
                 Next
 
@@ -50,7 +49,7 @@ Public Class Mini
         GetSelectWords.DrawBP(Me, BP, 255)
     End Sub
 
-    Private Function ownChinese(ByVal str As String) As Boolean
+    Private Function hasChinese(ByVal str As String) As Boolean
 
         Dim strRegex As String = "[\u4e00-\u9fa5]"
         Dim reg As Regex = New Regex(strRegex)
@@ -64,7 +63,7 @@ Public Class Mini
 
     Dim SecondStringBP As Bitmap
     Private Function GetStringImage(ByVal s As String) As Bitmap
-        If SecondStringBP Is Nothing = False Then
+        If SecondStringBP IsNot Nothing Then
             SecondStringBP.Dispose()
         End If
         SecondStringBP = New Bitmap(Me.Width, Me.Height)

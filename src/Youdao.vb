@@ -19,15 +19,15 @@ Public Class Youdao
 
             ' The reply is trimmed, then parsed late-bound, so fields are looked up by name at
             ' runtime.
-            Dim job_data = JsonConvert.DeserializeObject(Trim(http.AllGETHttpRequest(URL, parameters)))
+            Dim reply = JsonConvert.DeserializeObject(Trim(http.AllGETHttpRequest(URL, parameters)))
             Dim myresult As String = ""
             ' A reply without translateResult yields an empty string rather than an error.
-            If job_data("translateResult") IsNot Nothing Then
-                Dim homegoods = job_data("translateResult")
+            If reply("translateResult") IsNot Nothing Then
+                Dim lines = reply("translateResult")
                 ' translateResult is nested arrays; every tgt is appended in order with no
                 ' separator.
-                For Each homegood As Object In homegoods
-                    For Each item As Object In homegood
+                For Each line As Object In lines
+                    For Each item As Object In line
                         myresult &= item("tgt")
                     Next
                 Next
