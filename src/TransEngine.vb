@@ -1,7 +1,6 @@
 Imports System.Web
 Imports Newtonsoft
 Imports Newtonsoft.Json
-Imports System.Deployment.Application
 
 ''' <summary>
 ''' Pairs a numeric engine id with its name; both are settable after construction.

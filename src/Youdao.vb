@@ -2,7 +2,6 @@ Imports System.Text
 Imports System.Web
 Imports Newtonsoft
 Imports Newtonsoft.Json
-Imports System.Deployment.Application
 Public Class Youdao
     Implements InterfaceTransfer
 
