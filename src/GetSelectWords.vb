@@ -4,6 +4,8 @@
 Module GetSelectWords
     Public main_window As Form1
     Public no_remove As Boolean
+    Public Const WM_SYSCOMMAND As Integer = &H112
+    Public Const SC_DRAGMOVE As Integer = &HF012
     Dim last_words As String
     WithEvents select_timer As New Timer With {.Interval = 500}
 

@@ -86,7 +86,7 @@ Public Class Mini
     Private Sub Mini_MouseDown(sender As Object, e As MouseEventArgs) Handles Me.MouseDown
         If GetSelectWords.no_remove Then Return
         GetSelectWords.ReleaseCapture()
-        GetSelectWords.SendMessage(Me.Handle.ToInt32, &H112&, &HF012&, 0)
+        GetSelectWords.SendMessage(Me.Handle.ToInt32, GetSelectWords.WM_SYSCOMMAND, GetSelectWords.SC_DRAGMOVE, 0)
     End Sub
 
 

@@ -1,9 +1,6 @@
 ' Stand-in for Windows' user32 ReleaseCapture and SendMessage, which Mono doesn't have:
 ' managed code that does what Mini_MouseDown asks of them (drag the window with the mouse).
 Partial Module GetSelectWords
-    Private Const WM_SYSCOMMAND As Integer = &H112
-    Private Const SC_DRAGMOVE As Integer = &HF012
-
     Function ReleaseCapture() As Boolean
         For Each f As Form In Application.OpenForms
             f.Capture = False
